@@ -817,8 +817,8 @@ Public Class BasicDemo
 
         ' Width is rounded down to a multiple of 16 and height to a multiple of 4. For example,
         ' 1000×1001 becomes 992×1000.
-        FrameWidth = CUInt(CLng(FrameWidth) \ 16 * 16)
-        FrameHeight = FrameHeight \ 4 * 4
+        FrameWidth = CUInt((CLng(FrameWidth) \ 16) * 16)
+        FrameHeight = (FrameHeight \ 4) * 4
 
         ' Width and Height are written with grabbing stopped.
         If m_bIsGrabbing Then
@@ -1239,10 +1239,10 @@ Public Class BasicDemo
         Dim FrameWidth, FrameHeight As Integer
         ' Sizes and X offset are rounded down to multiples of 16 and Y values to multiples of 4.
         ' For example, a width of 600 becomes 592 and X = 200 becomes 192.
-        FrameWidth = CInt(Rect.Width \ 16 * 16)
-        FrameHeight = CInt(Rect.Height \ 4 * 4)
-        OffsetX = CInt(Rect.X \ 16 * 16)
-        OffsetY = CInt(Rect.Y \ 4 * 4)
+        FrameWidth = CInt((Rect.Width \ 16) * 16)
+        FrameHeight = CInt((Rect.Height \ 4) * 4)
+        OffsetX = CInt((Rect.X \ 16) * 16)
+        OffsetY = CInt((Rect.Y \ 4) * 4)
 
         ' ch:设置ROI间隔 | en:Set Roi interval
         If m_bIsGrabbing Then
@@ -1326,6 +1326,7 @@ Public Class BasicDemo
         Try
             ' Dispose must come before Delete, or the file is still locked by the Image.
             PictureBoxDisplay.Image.Dispose()
+            PictureBoxDisplay.Image = Nothing
             System.IO.File.Delete("./ROIpause.bmp")
         Catch ex As System.IO.IOException
             MsgBox("请删除根目录下的ROIpause.bmp图片，即可正常设置ROI")

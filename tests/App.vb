@@ -93,12 +93,36 @@ Public NotInheritable Class App
         WaitFor(Function() Shown.Contains(text), timeoutMs)
     End Sub
 
+    ''' <summary>A private field of the main window, such as the grab thread or the last frame's info.</summary>
+    Public Function Field(Of T)(ByVal name As String) As T
+        Return CType(GetType(Global.BasicDemo.BasicDemo).GetField(name, BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(Form), T)
+    End Function
+
     ''' <summary>The camera the main window drives, to read back what it wrote.</summary>
     Public ReadOnly Property Camera As MyCamera
         Get
-            Return CType(GetType(Global.BasicDemo.BasicDemo).GetField("dev", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(Form), MyCamera)
+            Return Field(Of MyCamera)("dev")
         End Get
     End Property
+
+    Public ReadOnly Property FrameNum As UInteger
+        Get
+            Return Field(Of MyCamera.MV_FRAME_OUT_INFO_EX)("m_stFrameInfo").nFrameNum
+        End Get
+    End Property
+
+    ''' <summary>Raises a mouse event (MouseDown, MouseMove, MouseUp) on a control, on the program's thread.</summary>
+    Public Sub Mouse(ByVal target As Control, ByVal eventName As String, ByVal x As Integer, ByVal y As Integer)
+        Run(Sub() GetType(Control).GetMethod("On" & eventName, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(target, {New MouseEventArgs(MouseButtons.Left, 1, x, y, 0)}))
+    End Sub
+
+    ''' <summary>Searches and opens the first camera, as Device > search and Device > open do.</summary>
+    Public Sub OpenCamera()
+        Run(Sub()
+                Form.SearchDeviceToolStripMenuItem.PerformClick()
+                Form.OpenDeviceToolStripMenuItem.PerformClick()
+            End Sub)
+    End Sub
 
     Public Function EnumFeature(ByVal name As String) As UInteger
         Dim value As New MyCamera.MVCC_ENUMVALUE
