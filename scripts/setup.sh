@@ -9,5 +9,6 @@ if [ -n "$missing" ]; then
     apt-get update -qq
     DEBIAN_FRONTEND=noninteractive apt-get install -y -qq --no-install-recommends $missing >/dev/null
 fi
-dotnet build tests/BasicDemo.Tests.vbproj -c Release -nologo -v q
+dotnet build src/BasicDemo.vbproj -c Release -nologo -v q
+dotnet build stubs/StageController/StageController.vbproj -c Release -nologo -v q
 export MONO_IOMAP=all

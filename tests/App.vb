@@ -113,7 +113,11 @@ Public NotInheritable Class App
 
     ''' <summary>Raises a mouse event (MouseDown, MouseMove, MouseUp) on a control, on the program's thread.</summary>
     Public Sub Mouse(ByVal target As Control, ByVal eventName As String, ByVal x As Integer, ByVal y As Integer)
-        Run(Sub() GetType(Control).GetMethod("On" & eventName, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(target, {New MouseEventArgs(MouseButtons.Left, 1, x, y, 0)}))
+        Raise(target, eventName, New MouseEventArgs(MouseButtons.Left, 1, x, y, 0))
+    End Sub
+
+    Public Sub Raise(ByVal target As Control, ByVal eventName As String, ByVal e As EventArgs)
+        Run(Sub() GetType(Control).GetMethod("On" & eventName, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(target, {e}))
     End Sub
 
     ''' <summary>Searches and opens the first camera, as Device > search and Device > open do.</summary>
