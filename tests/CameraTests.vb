@@ -48,6 +48,7 @@ Public Class CameraTests
             Dim first As UInteger = app.FrameNum
             Thread.Sleep(1000)
             Assert.InRange(app.FrameNum - first, 20UI, 32UI)
+            app.Run(Sub() f.Location = Point.Empty)
             Dim origin As Point = app.Read(Function() f.PictureBoxDisplay.PointToScreen(Point.Empty))
             Using shot As New Bitmap(720, 540), g As Graphics = Graphics.FromImage(shot)
                 g.CopyFromScreen(origin, Point.Empty, shot.Size)

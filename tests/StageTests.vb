@@ -40,8 +40,12 @@ Public Class StageTests
     <Fact>
     Public Sub OpenPortWithNoStageAnsweringSaysNoPortFound()
         Using app As New App()
-            app.Run(Sub() Global.BasicDemo.My.MyProject.Forms.SerialPortCommunication.cmbPortNumber.Text = "9")
-            OpenPort(app, False)
+            File.Move("COM3", "COM3.away")
+            Try
+                OpenPort(app, False)
+            Finally
+                File.Move("COM3.away", "COM3")
+            End Try
             Assert.Equal({"未检测到串口"}, app.Shown)
             Assert.Equal("CLOSE", app.Read(Function() app.Form.txtPortStatus.Text))
         End Using
