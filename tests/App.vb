@@ -116,6 +116,7 @@ Public NotInheritable Class App
         Raise(target, eventName, New MouseEventArgs(MouseButtons.Left, 1, x, y, 0))
     End Sub
 
+    ''' <summary>Raises a control's event (KeyDown, MouseDown, ...) through its On... method, on the program's thread.</summary>
     Public Sub Raise(ByVal target As Control, ByVal eventName As String, ByVal e As EventArgs)
         Run(Sub() GetType(Control).GetMethod("On" & eventName, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(target, {e}))
     End Sub

@@ -1,6 +1,5 @@
 Imports System.IO
 Imports System.Reflection
-Imports System.Threading
 
 ''' <summary>Jobs 12 to 17 on the stage stand-in, which tests/run.sh starts (time scale 40).</summary>
 Public Class StageTests
