@@ -121,6 +121,26 @@ Public NotInheritable Class App
         Run(Sub() GetType(Control).GetMethod("On" & eventName, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(target, {e}))
     End Sub
 
+    ''' <summary>The picture box as the screen shows it, with the window moved to the screen's corner and painted.</summary>
+    Public Function Picture() As Bitmap
+        Run(Sub()
+                Form.Location = Point.Empty
+                Form.PictureBoxDisplay.Update()
+            End Sub)
+        Thread.Sleep(200)
+        Dim origin As Point = Read(Function() Form.PictureBoxDisplay.PointToScreen(Point.Empty))
+        Dim shot As New Bitmap(720, 540)
+        Using g As Graphics = Graphics.FromImage(shot)
+            g.CopyFromScreen(origin, Point.Empty, shot.Size)
+        End Using
+        Return shot
+    End Function
+
+    ''' <summary>How many colours a screenshot of the picture box has along row y, from x = left to its right edge.</summary>
+    Public Shared Function Colours(ByVal shot As Bitmap, ByVal y As Integer, ByVal left As Integer) As Integer
+        Return Enumerable.Range(left, shot.Width - left).Select(Function(x) shot.GetPixel(x, y).ToArgb()).Distinct().Count()
+    End Function
+
     ''' <summary>Searches and opens the first camera, as Device > search and Device > open do.</summary>
     Public Sub OpenCamera()
         Run(Sub()

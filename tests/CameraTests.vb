@@ -48,15 +48,8 @@ Public Class CameraTests
             Dim first As UInteger = app.FrameNum
             Thread.Sleep(1000)
             Assert.InRange(app.FrameNum - first, 20UI, 32UI)
-            app.Run(Sub() f.Location = Point.Empty)
-            Dim origin As Point = app.Read(Function() f.PictureBoxDisplay.PointToScreen(Point.Empty))
-            Using shot As New Bitmap(720, 540), g As Graphics = Graphics.FromImage(shot)
-                g.CopyFromScreen(origin, Point.Empty, shot.Size)
-                Dim colours As New HashSet(Of Integer)
-                For x As Integer = 0 To 719 Step 3
-                    colours.Add(shot.GetPixel(x, 270).ToArgb())
-                Next
-                Assert.True(colours.Count > 50, "the picture box shows " & colours.Count & " colours")
+            Using shot As Bitmap = app.Picture()
+                Assert.InRange(App.Colours(shot, 270, 0), 51, 720)
             End Using
             app.Run(Sub() f.ButtonStopGrabbing.PerformClick())
             Assert.False(app.Field(Of Thread)("m_hGrabHandle").IsAlive)
@@ -145,6 +138,18 @@ Public Class CameraTests
         End Using
     End Sub
 
+    ''' <summary>
+    ''' The frozen frame is stretched to the whole 720x540 box, whatever the ROI, so its right edge
+    ''' shows the frame's greys, not the box's own grey; the selection tints it blue.
+    ''' </summary>
+    Private Shared Sub AssertFrozenFrameFillsTheBoxUnderTheSelection(ByVal app As App, ByVal inSelection As Point)
+        Using shot As Bitmap = app.Picture()
+            Assert.InRange(App.Colours(shot, 500, 600), 21, 120)
+            Dim tint As Color = shot.GetPixel(inSelection.X, inSelection.Y)
+            Assert.InRange(CInt(tint.B) - tint.R, 40, 255)
+        End Using
+    End Sub
+
     <Fact>
     Public Sub DraggingOnThePictureSetsTheRoiInSensorPixels()
         Using app As New App()
@@ -153,6 +158,7 @@ Public Class CameraTests
             app.Mouse(f.PictureBoxDisplay, "MouseDown", 100, 80)
             Assert.True(File.Exists("ROIpause.bmp"))
             app.Mouse(f.PictureBoxDisplay, "MouseMove", 400, 380)
+            AssertFrozenFrameFillsTheBoxUnderTheSelection(app, New Point(250, 230))
             app.Mouse(f.PictureBoxDisplay, "MouseUp", 400, 380)
             Assert.Equal({592UI, 600UI, 192UI, 160UI}, {app.IntFeature("Width"), app.IntFeature("Height"), app.IntFeature("OffsetX"), app.IntFeature("OffsetY")})
             Assert.False(File.Exists("ROIpause.bmp"))
@@ -160,6 +166,7 @@ Public Class CameraTests
             App.WaitFor(Function() app.Field(Of MyCamera.MV_FRAME_OUT_INFO_EX)("m_stFrameInfo").nWidth = 592)
             app.Mouse(f.PictureBoxDisplay, "MouseDown", 10, 10)
             app.Mouse(f.PictureBoxDisplay, "MouseMove", 20, 20)
+            AssertFrozenFrameFillsTheBoxUnderTheSelection(app, New Point(15, 15))
             app.Mouse(f.PictureBoxDisplay, "MouseUp", 20, 20)
             Assert.Equal({"ROI size is illegal"}, app.Shown)
             Assert.Equal(592UI, app.IntFeature("Width"))
