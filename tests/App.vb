@@ -20,7 +20,9 @@ Public NotInheritable Class App
         ui = New Thread(Sub() GetType(Global.BasicDemo.BasicDemo).Assembly.EntryPoint.Invoke(Nothing, {New String() {}}))
         ui.SetApartmentState(ApartmentState.STA)
         ui.Start()
-        Form = WaitFor(Function() OpenForms().OfType(Of Global.BasicDemo.BasicDemo).FirstOrDefault(Function(f) f.Visible), 30000)
+        ' Mono shows the form before it records the form's thread; until then Invoke would run a
+        ' step here, on this thread, with this thread's own default forms.
+        Form = WaitFor(Function() OpenForms().OfType(Of Global.BasicDemo.BasicDemo).FirstOrDefault(Function(f) f.Visible AndAlso f.InvokeRequired), 30000)
         Dim watcher As New Thread(AddressOf AnswerMessageBoxes) With {.IsBackground = True}
         watcher.Start()
     End Sub
