@@ -1155,9 +1155,15 @@ Public Class BasicDemo
         Dim totalCaptureNumber As Integer = textboxsaveImgNum.Text
         Dim capturedNumber As Integer = 0
         ' Only saves of a new frame count. With a total of 0 or less, one capture is still
-        ' attempted before the loop exits.
+        ' attempted before the loop exits. A failed save of a new frame, or a state that no new
+        ' frame changes, ends the scan after CaptureImg's message.
         Do
-            If CaptureImg(preFrameNum) Then capturedNumber = capturedNumber + 1
+            Dim lastFrameNum As UInteger = preFrameNum
+            If CaptureImg(preFrameNum) Then
+                capturedNumber = capturedNumber + 1
+            ElseIf preFrameNum <> lastFrameNum Or m_bIsGrabbing = False Then
+                Exit Sub
+            End If
             If capturedNumber >= totalCaptureNumber Then Exit Do
         Loop
         MessageBox.Show("拍照完成")
@@ -1292,7 +1298,7 @@ Public Class BasicDemo
         End If
 
         RectStartPoint = e.Location
-        CaptureImg()
+        If CaptureImg() = False Then Return
         ButtonStopGrabbing_Click(Nothing, Nothing)
         ' Image.FromFile keeps the file open until the Image is disposed. The mouse-up handler
         ' disposes it before deleting the file.

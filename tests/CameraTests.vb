@@ -154,7 +154,18 @@ Public Class CameraTests
     Public Sub DraggingOnThePictureSetsTheRoiInSensorPixels()
         Using app As New App()
             Dim f = app.Form
-            StartGrabbing(app)
+            app.OpenCamera()
+            app.Run(Sub()
+                        f.RadioButtonTriggerOn.Checked = True
+                        f.CheckBoxSoftware.Checked = True
+                        f.ButtonStartGrabbing.PerformClick()
+                    End Sub)
+            app.Mouse(f.PictureBoxDisplay, "MouseDown", 100, 80)
+            Assert.Equal({"Save ROIpause Fail!"}, app.Shown)
+            Assert.True(app.Field(Of Boolean)("m_bIsGrabbing"))
+            app.Clear()
+            app.Run(Sub() f.RadioButtonTriggerOff.Checked = True)
+            App.WaitFor(Function() app.FrameNum > 0UI)
             app.Mouse(f.PictureBoxDisplay, "MouseDown", 100, 80)
             Assert.True(File.Exists("ROIpause.bmp"))
             app.Mouse(f.PictureBoxDisplay, "MouseMove", 400, 380)
@@ -162,6 +173,8 @@ Public Class CameraTests
             app.Mouse(f.PictureBoxDisplay, "MouseUp", 400, 380)
             Assert.Equal({592UI, 600UI, 192UI, 160UI}, {app.IntFeature("Width"), app.IntFeature("Height"), app.IntFeature("OffsetX"), app.IntFeature("OffsetY")})
             Assert.False(File.Exists("ROIpause.bmp"))
+            ' A repaint, as when a message box closes over the picture, must find no disposed frame.
+            app.Run(Sub() f.PictureBoxDisplay.Refresh())
             Assert.Empty(app.Shown)
             App.WaitFor(Function() app.Field(Of MyCamera.MV_FRAME_OUT_INFO_EX)("m_stFrameInfo").nWidth = 592)
             app.Mouse(f.PictureBoxDisplay, "MouseDown", 10, 10)

@@ -112,11 +112,18 @@ Public Class StageTests
                 app.Run(Sub() f.btnStartCapture.PerformClick())
                 Assert.Equal({"please input the POS and SPEED !"}, app.Shown)
                 app.Clear()
-                GetType(Global.BasicDemo.BasicDemo).GetField("savePath", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(f, folder)
+                Dim savePath As FieldInfo = GetType(Global.BasicDemo.BasicDemo).GetField("savePath", BindingFlags.NonPublic Or BindingFlags.Instance)
+                savePath.SetValue(f, Path.Combine(folder, "missing"))
                 app.Run(Sub()
                             f.RadioButton375.Checked = True
                             f.textboxsaveImgNum.Text = "3"
                         End Sub)
+                app.Post(Sub() f.btnStartCapture.PerformClick())
+                app.WaitMessage("Save Image fail!", 120000)
+                Threading.Thread.Sleep(500)
+                Assert.Equal({"Save Image fail!"}, app.Shown)
+                app.Clear()
+                savePath.SetValue(f, folder)
                 Dim logStart As Long = New FileInfo("stage.log").Length
                 app.Post(Sub() f.btnStartCapture.PerformClick())
                 app.WaitMessage("拍照完成", 120000)
