@@ -96,6 +96,7 @@ Public Class BasicDemo
 
                 Marshal.Copy(device.SpecialInfo.stGigEInfo, 0, pDeviceInfo, 216)
                 stGigEDeviceInfo = CType(Marshal.PtrToStructure(pDeviceInfo, GetType(MyCamera.MV_GIGE_DEVICE_INFO)), MyCamera.MV_GIGE_DEVICE_INFO)
+                Marshal.FreeHGlobal(pDeviceInfo)
 
                 ' The most significant byte becomes the first dotted field. For example,
                 ' &H01020304 splits into 1, 2, 3 and 4.
@@ -118,6 +119,7 @@ Public Class BasicDemo
 
                 Marshal.Copy(device.SpecialInfo.stUsb3VInfo, 0, pDeviceInfo, 540)
                 usbDeviceInfo = CType(Marshal.PtrToStructure(pDeviceInfo, GetType(MyCamera.MV_USB3_DEVICE_INFO)), MyCamera.MV_USB3_DEVICE_INFO)
+                Marshal.FreeHGlobal(pDeviceInfo)
 
                 If usbDeviceInfo.chUserDefinedName = "" Then
                     strUserDefineName = "U3V:" + "[" + Convert.ToString(i) + "] " + usbDeviceInfo.chModelName + "(" + usbDeviceInfo.chSerialNumber + ")"
@@ -189,6 +191,8 @@ Public Class BasicDemo
         ' ch:获取触发模式 | en:Get trigger mode
         nRet = dev.MV_CC_GetEnumValue_NET("TriggerMode", intValue)
         If 0 <> nRet Then
+            dev.MV_CC_CloseDevice_NET()
+            dev.MV_CC_DestroyDevice_NET()
             MsgBox("Fail to acquire trigger mode")
             Return
         End If
@@ -208,6 +212,8 @@ Public Class BasicDemo
         ' ch:获取触发源 | en:Get trigger source
         nRet = dev.MV_CC_GetEnumValue_NET("TriggerSource", intTriggerSource)
         If 0 <> nRet Then
+            dev.MV_CC_CloseDevice_NET()
+            dev.MV_CC_DestroyDevice_NET()
             MsgBox("Fail to acquire trigger source")
             Return
         End If
@@ -440,6 +446,7 @@ Public Class BasicDemo
             m_bIsGrabbing = False
             m_hGrabHandle.Join()
             MsgBox("Fail to start grabbing")
+            Return
         End If
 
         ButtonStartGrabbing.Enabled = False
@@ -508,6 +515,7 @@ Public Class BasicDemo
 
         If True = RemoveCustomPixelFormats(m_stFrameInfo.enPixelType) Then
             MsgBox("Not Support!")
+            Return
         End If
 
         Dim nRet As Integer
@@ -559,6 +567,7 @@ Public Class BasicDemo
 
         If True = RemoveCustomPixelFormats(m_stFrameInfo.enPixelType) Then
             MsgBox("Not Support!")
+            Return
         End If
 
         Dim nRet As Integer
@@ -606,6 +615,7 @@ Public Class BasicDemo
 
         If True = RemoveCustomPixelFormats(m_stFrameInfo.enPixelType) Then
             MsgBox("Not Support!")
+            Return
         End If
 
         Dim nRet As Integer
@@ -651,6 +661,7 @@ Public Class BasicDemo
 
         If True = RemoveCustomPixelFormats(m_stFrameInfo.enPixelType) Then
             MsgBox("Not Support!")
+            Return
         End If
 
         Dim nRet As Integer
@@ -1008,6 +1019,7 @@ Public Class BasicDemo
 
         If True = RemoveCustomPixelFormats(m_stFrameInfo.enPixelType) Then
             MsgBox("Not Support!")
+            Return False
         End If
 
         'If nFrameNum = preFrameNum then keep waiting for new frame
@@ -1065,6 +1077,7 @@ Public Class BasicDemo
 
         If True = RemoveCustomPixelFormats(m_stFrameInfo.enPixelType) Then
             MsgBox("Not Support!")
+            Return False
         End If
 
         Dim nRet As Integer
@@ -1161,7 +1174,7 @@ Public Class BasicDemo
             Dim lastFrameNum As UInteger = preFrameNum
             If CaptureImg(preFrameNum) Then
                 capturedNumber = capturedNumber + 1
-            ElseIf preFrameNum <> lastFrameNum Or m_bIsGrabbing = False Then
+            ElseIf preFrameNum <> lastFrameNum Or m_bIsGrabbing = False Or RemoveCustomPixelFormats(m_stFrameInfo.enPixelType) Then
                 Exit Sub
             End If
             If capturedNumber >= totalCaptureNumber Then Exit Do
