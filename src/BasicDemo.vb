@@ -1128,7 +1128,7 @@ Public Class BasicDemo
             Exit Sub
         End If
 
-        If textboxSpeed.Text = "" Or textboxStartPOS.Text = "" Then
+        If textboxSpeed.Text = "" Or textboxStartPOS.Text = "" Or textboxsaveImgNum.Text = "" Then
             MessageBox.Show("please input the POS and SPEED !")
             Exit Sub
         End If

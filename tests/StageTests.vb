@@ -110,7 +110,12 @@ Public Class StageTests
                 OpenPort(app, False)
                 app.Clear()
                 app.Run(Sub() f.btnStartCapture.PerformClick())
-                Assert.Equal({"please input the POS and SPEED !"}, app.Shown)
+                app.Run(Sub()
+                            f.RadioButton375.Checked = True
+                            f.textboxsaveImgNum.Text = ""
+                            f.btnStartCapture.PerformClick()
+                        End Sub)
+                Assert.Equal({"please input the POS and SPEED !", "please input the POS and SPEED !"}, app.Shown)
                 app.Clear()
                 Dim savePath As FieldInfo = GetType(Global.BasicDemo.BasicDemo).GetField("savePath", BindingFlags.NonPublic Or BindingFlags.Instance)
                 savePath.SetValue(f, Path.Combine(folder, "missing"))
