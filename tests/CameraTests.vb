@@ -11,15 +11,20 @@ Public Class CameraTests
         App.WaitFor(Function() app.FrameNum > 0UI)
     End Sub
 
+    ''' <summary>Opens the first camera and sets trigger mode with the software source, as the radio button and check box do.</summary>
+    Private Shared Sub OpenInSoftwareTriggerMode(ByVal app As App)
+        app.OpenCamera()
+        app.Run(Sub()
+                    app.Form.RadioButtonTriggerOn.Checked = True
+                    app.Form.CheckBoxSoftware.Checked = True
+                End Sub)
+    End Sub
+
     <Fact>
     Public Sub TriggerModeWithSoftwareSourceYieldsOneFramePerTriggerOnce()
         Using app As New App()
             Dim f = app.Form
-            app.OpenCamera()
-            app.Run(Sub()
-                        f.RadioButtonTriggerOn.Checked = True
-                        f.CheckBoxSoftware.Checked = True
-                    End Sub)
+            OpenInSoftwareTriggerMode(app)
             Assert.Equal({1UI, 7UI}, {app.EnumFeature("TriggerMode"), app.EnumFeature("TriggerSource")})
             app.Run(Sub() f.ButtonStartGrabbing.PerformClick())
             Thread.Sleep(300)
@@ -154,12 +159,8 @@ Public Class CameraTests
     Public Sub DraggingOnThePictureSetsTheRoiInSensorPixels()
         Using app As New App()
             Dim f = app.Form
-            app.OpenCamera()
-            app.Run(Sub()
-                        f.RadioButtonTriggerOn.Checked = True
-                        f.CheckBoxSoftware.Checked = True
-                        f.ButtonStartGrabbing.PerformClick()
-                    End Sub)
+            OpenInSoftwareTriggerMode(app)
+            app.Run(Sub() f.ButtonStartGrabbing.PerformClick())
             app.Mouse(f.PictureBoxDisplay, "MouseDown", 100, 80)
             Assert.Equal({"Save ROIpause Fail!"}, app.Shown)
             Assert.True(app.Field(Of Boolean)("m_bIsGrabbing"))
