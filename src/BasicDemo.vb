@@ -36,7 +36,7 @@ Public Class BasicDemo
     ''' </summary>
     Dim startingLine As Integer = -80000
 
-    Private Sub Thread_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub BasicDemo_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
         ' This lets ReceiveThreadProcess read PictureBoxDisplay.Handle and
         ' RadioButtonTriggerOn.Checked from the grab thread without an exception.
@@ -396,7 +396,7 @@ Public Class BasicDemo
                 m_ReadWriteLock.ReleaseWriterLock()
                 ' The copy happens before this check, so m_stFrameInfo can describe a
                 ' custom-format frame. The save paths test the format again for that reason.
-                If True = RemoveCustomPixelFormats(stFrameInfo.stFrameInfo.enPixelType) Then
+                If True = IsCustomPixelFormat(stFrameInfo.stFrameInfo.enPixelType) Then
                     nRet = dev.MV_CC_FreeImageBuffer_NET(stFrameInfo)
                     Continue While
                 End If
@@ -513,7 +513,7 @@ Public Class BasicDemo
             Return
         End If
 
-        If True = RemoveCustomPixelFormats(m_stFrameInfo.enPixelType) Then
+        If True = IsCustomPixelFormat(m_stFrameInfo.enPixelType) Then
             MsgBox("Not Support!")
             Return
         End If
@@ -565,7 +565,7 @@ Public Class BasicDemo
             Return
         End If
 
-        If True = RemoveCustomPixelFormats(m_stFrameInfo.enPixelType) Then
+        If True = IsCustomPixelFormat(m_stFrameInfo.enPixelType) Then
             MsgBox("Not Support!")
             Return
         End If
@@ -613,7 +613,7 @@ Public Class BasicDemo
             Return
         End If
 
-        If True = RemoveCustomPixelFormats(m_stFrameInfo.enPixelType) Then
+        If True = IsCustomPixelFormat(m_stFrameInfo.enPixelType) Then
             MsgBox("Not Support!")
             Return
         End If
@@ -659,7 +659,7 @@ Public Class BasicDemo
             Return
         End If
 
-        If True = RemoveCustomPixelFormats(m_stFrameInfo.enPixelType) Then
+        If True = IsCustomPixelFormat(m_stFrameInfo.enPixelType) Then
             MsgBox("Not Support!")
             Return
         End If
@@ -887,7 +887,7 @@ Public Class BasicDemo
     ''' The grab thread is joined before the device is closed. Return codes are ignored because the
     ''' form is closing.
     ''' </summary>
-    Private Sub Thread_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles MyBase.FormClosing
+    Private Sub BasicDemo_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles MyBase.FormClosing
 
         If m_bIsGrabbing = True Then
             m_bIsGrabbing = False
@@ -907,7 +907,7 @@ Public Class BasicDemo
     ''' Pixel types with bit 31 set count as custom. They are not displayed, and the save paths
     ''' report them.
     ''' </summary>
-    Public Function RemoveCustomPixelFormats(ByVal enPixelFormat As MyCamera.MvGvspPixelType) As Boolean
+    Public Function IsCustomPixelFormat(ByVal enPixelFormat As MyCamera.MvGvspPixelType) As Boolean
         Dim ret As Integer = enPixelFormat And &H80000000
         If ret <> &H80000000 Then
             Return False
@@ -1017,7 +1017,7 @@ Public Class BasicDemo
             Return False
         End If
 
-        If True = RemoveCustomPixelFormats(m_stFrameInfo.enPixelType) Then
+        If True = IsCustomPixelFormat(m_stFrameInfo.enPixelType) Then
             MsgBox("Not Support!")
             Return False
         End If
@@ -1075,7 +1075,7 @@ Public Class BasicDemo
             Return False
         End If
 
-        If True = RemoveCustomPixelFormats(m_stFrameInfo.enPixelType) Then
+        If True = IsCustomPixelFormat(m_stFrameInfo.enPixelType) Then
             MsgBox("Not Support!")
             Return False
         End If
@@ -1174,7 +1174,7 @@ Public Class BasicDemo
             Dim lastFrameNum As UInteger = preFrameNum
             If CaptureImg(preFrameNum) Then
                 capturedNumber = capturedNumber + 1
-            ElseIf preFrameNum <> lastFrameNum Or m_bIsGrabbing = False Or RemoveCustomPixelFormats(m_stFrameInfo.enPixelType) Then
+            ElseIf preFrameNum <> lastFrameNum Or m_bIsGrabbing = False Or IsCustomPixelFormat(m_stFrameInfo.enPixelType) Then
                 Exit Sub
             End If
             If capturedNumber >= totalCaptureNumber Then Exit Do
