@@ -83,8 +83,7 @@ Public Class BasicDemo
         ' pDeviceInfo.
         For i = 0 To m_stDeviceInfoList.nDeviceNum - 1
 
-            Dim device As MyCamera.MV_CC_DEVICE_INFO = New MyCamera.MV_CC_DEVICE_INFO
-            device = CType(Marshal.PtrToStructure(m_stDeviceInfoList.pDeviceInfo(i), GetType(MyCamera.MV_CC_DEVICE_INFO)), MyCamera.MV_CC_DEVICE_INFO)
+            Dim device As MyCamera.MV_CC_DEVICE_INFO = CType(Marshal.PtrToStructure(m_stDeviceInfoList.pDeviceInfo(i), GetType(MyCamera.MV_CC_DEVICE_INFO)), MyCamera.MV_CC_DEVICE_INFO)
 
             ' Any type other than 1 is read as the USB3 Vision layout.
             If 1 = device.nTLayerType Then
@@ -367,9 +366,7 @@ Public Class BasicDemo
         'Image Data Process
 
         Dim stFrameInfo As MyCamera.MV_FRAME_OUT = New MyCamera.MV_FRAME_OUT()
-        stFrameInfo = New MyCamera.MV_FRAME_OUT()
         Dim stDisplayInfo As MyCamera.MV_DISPLAY_FRAME_INFO = New MyCamera.MV_DISPLAY_FRAME_INFO()
-        stDisplayInfo = New MyCamera.MV_DISPLAY_FRAME_INFO()
         Dim nRet As Integer = 0
 
         ' ch:抓取图像 | en:Acquire image
@@ -703,7 +700,6 @@ Public Class BasicDemo
         Dim nRet As Integer
 
         Dim floatValue As MyCamera.MVCC_FLOATVALUE = New MyCamera.MVCC_FLOATVALUE()
-        floatValue = New MyCamera.MVCC_FLOATVALUE()
 
         'ch:获取曝光时间 | en:Get Exposure Time
         nRet = dev.MV_CC_GetFloatValue_NET("ExposureTime", floatValue)
@@ -804,13 +800,13 @@ Public Class BasicDemo
         End If
 
         'ch:设置曝光时间 | en:Set Exposure Time
-        nRet = dev.MV_CC_SetFloatValue_NET("ExposureTime", CType(ExposureTime, Single))
+        nRet = dev.MV_CC_SetFloatValue_NET("ExposureTime", ExposureTime)
         If 0 <> nRet Then
             MsgBox("Fail to set exposure time")
         End If
 
         'ch:设置增益 | en:Set Gain
-        nRet = dev.MV_CC_SetFloatValue_NET("Gain", CType(Gain, Single))
+        nRet = dev.MV_CC_SetFloatValue_NET("Gain", Gain)
         If 0 <> nRet Then
             MsgBox("Fail to set gain")
         End If
@@ -821,26 +817,26 @@ Public Class BasicDemo
             MsgBox("Set frame rate enable fail")
         End If
 
-        nRet = dev.MV_CC_SetFloatValue_NET("AcquisitionFrameRate", CType(FrameRate, Single))
+        nRet = dev.MV_CC_SetFloatValue_NET("AcquisitionFrameRate", FrameRate)
         If 0 <> nRet Then
             MsgBox("Fail to set frame rate")
         End If
 
         ' Width is rounded down to a multiple of 16 and height to a multiple of 4. For example,
         ' 1000×1001 becomes 992×1000.
-        FrameWidth = CUInt((CLng(FrameWidth) \ 16) * 16)
+        FrameWidth = (FrameWidth \ 16) * 16
         FrameHeight = (FrameHeight \ 4) * 4
 
         ' Width and Height are written with grabbing stopped.
         If m_bIsGrabbing Then
             ButtonStopGrabbing_Click(Nothing, Nothing)
         End If
-        nRet = dev.MV_CC_SetIntValue_NET("Width", CType(FrameWidth, UInteger))
+        nRet = dev.MV_CC_SetIntValue_NET("Width", FrameWidth)
         If 0 <> nRet Then
             MsgBox("set width Fail!")
         End If
 
-        nRet = dev.MV_CC_SetIntValue_NET("Height", CType(FrameHeight, UInteger))
+        nRet = dev.MV_CC_SetIntValue_NET("Height", FrameHeight)
         If 0 <> nRet Then
             MsgBox("set Height Fail!")
         End If
@@ -1258,10 +1254,10 @@ Public Class BasicDemo
         Dim FrameWidth, FrameHeight As Integer
         ' Sizes and X offset are rounded down to multiples of 16 and Y values to multiples of 4.
         ' For example, a width of 600 becomes 592 and X = 200 becomes 192.
-        FrameWidth = CInt((Rect.Width \ 16) * 16)
-        FrameHeight = CInt((Rect.Height \ 4) * 4)
-        OffsetX = CInt((Rect.X \ 16) * 16)
-        OffsetY = CInt((Rect.Y \ 4) * 4)
+        FrameWidth = (Rect.Width \ 16) * 16
+        FrameHeight = (Rect.Height \ 4) * 4
+        OffsetX = (Rect.X \ 16) * 16
+        OffsetY = (Rect.Y \ 4) * 4
 
         ' ch:设置ROI间隔 | en:Set Roi interval
         If m_bIsGrabbing Then
@@ -1434,7 +1430,7 @@ Public Class BasicDemo
         If 0 <> nRet Then
             MsgBox("Fail to get frame rate")
         End If
-        frameRate = Convert.ToSingle(floatValue.fCurValue)
+        frameRate = floatValue.fCurValue
         Return frameRate
     End Function
 

@@ -71,7 +71,6 @@ Public Class SerialPortCommunication
         ' port number.
         If BasicDemo.AutoSearchToolStripMenuItem.Checked = True Then
             cmbBaudRate.Text = "9600"
-            ReDim portName(SerialPort.GetPortNames.Length)
             portName = System.IO.Ports.SerialPort.GetPortNames()
         End If
         For Each pn As String In portName
