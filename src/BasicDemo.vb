@@ -85,8 +85,8 @@ Public Class BasicDemo
 
             Dim device As MyCamera.MV_CC_DEVICE_INFO = CType(Marshal.PtrToStructure(m_stDeviceInfoList.pDeviceInfo(i), GetType(MyCamera.MV_CC_DEVICE_INFO)), MyCamera.MV_CC_DEVICE_INFO)
 
-            ' Any type other than 1 is read as the USB3 Vision layout.
-            If 1 = device.nTLayerType Then
+            ' Any type other than GigE is read as the USB3 Vision layout.
+            If MyCamera.MV_GIGE_DEVICE = device.nTLayerType Then
 
                 ' The fixed-size byte block is copied to unmanaged memory so PtrToStructure can
                 ' build the typed struct.
@@ -376,7 +376,7 @@ Public Class BasicDemo
             nRet = dev.MV_CC_GetImageBuffer_NET(stFrameInfo, 1000)
             If (MyCamera.MV_OK = nRet) Then
                 ' ch:对输出帧做必要的加锁处理 | en:Do necessary lock operation
-                m_ReadWriteLock.AcquireWriterLock(-1)
+                m_ReadWriteLock.AcquireWriterLock(Threading.Timeout.Infinite)
                 ' ch:动态扩展缓存 | en:Dynamic Expansion of Cache
                 If (stFrameInfo.stFrameInfo.nFrameLen > m_nBufSizeForDriver) Then
                     ' The buffer only ever grows. ReDim drops the old contents, which is harmless
@@ -474,7 +474,7 @@ Public Class BasicDemo
         'Set software trigger
         If CheckBoxSoftware.Checked = True Then
             'ch:设置触发源为软触发 | en:Set trigger source as software
-            Dim nRet As Integer = dev.MV_CC_SetEnumValue_NET("TriggerSource", 7)
+            Dim nRet As Integer = dev.MV_CC_SetEnumValue_NET("TriggerSource", MyCamera.MV_CAM_TRIGGER_SOURCE.MV_TRIGGER_SOURCE_SOFTWARE)
             If 0 <> nRet Then
                 MsgBox("Fail to set software trigger")
             End If
@@ -521,7 +521,7 @@ Public Class BasicDemo
 
         ' A writer lock rather than a reader lock keeps the grab thread from overwriting
         ' m_pBufForDriver while the SDK encodes it. Every exit path below releases it.
-        m_ReadWriteLock.AcquireWriterLock(-1)
+        m_ReadWriteLock.AcquireWriterLock(Threading.Timeout.Infinite)
         If 0 = m_stFrameInfo.nFrameLen Then
             m_ReadWriteLock.ReleaseWriterLock()
             MsgBox("Save Bmp Fail!")
@@ -571,7 +571,7 @@ Public Class BasicDemo
         Dim pData As IntPtr
         Dim stSaveParam As MyCamera.MV_SAVE_IMG_TO_FILE_PARAM = New MyCamera.MV_SAVE_IMG_TO_FILE_PARAM
 
-        m_ReadWriteLock.AcquireWriterLock(-1)
+        m_ReadWriteLock.AcquireWriterLock(Threading.Timeout.Infinite)
         If 0 = m_stFrameInfo.nFrameLen Then
             m_ReadWriteLock.ReleaseWriterLock()
             MsgBox("Save Jpeg Fail!")
@@ -619,7 +619,7 @@ Public Class BasicDemo
         Dim pData As IntPtr
         Dim stSaveParam As MyCamera.MV_SAVE_IMG_TO_FILE_PARAM = New MyCamera.MV_SAVE_IMG_TO_FILE_PARAM
 
-        m_ReadWriteLock.AcquireWriterLock(-1)
+        m_ReadWriteLock.AcquireWriterLock(Threading.Timeout.Infinite)
         If 0 = m_stFrameInfo.nFrameLen Then
             m_ReadWriteLock.ReleaseWriterLock()
             MsgBox("Save Png Fail!")
@@ -665,7 +665,7 @@ Public Class BasicDemo
         Dim pData As IntPtr
         Dim stSaveParam As MyCamera.MV_SAVE_IMG_TO_FILE_PARAM = New MyCamera.MV_SAVE_IMG_TO_FILE_PARAM
 
-        m_ReadWriteLock.AcquireWriterLock(-1)
+        m_ReadWriteLock.AcquireWriterLock(Threading.Timeout.Infinite)
         If 0 = m_stFrameInfo.nFrameLen Then
             m_ReadWriteLock.ReleaseWriterLock()
             MsgBox("Save Tiff Fail!")
@@ -977,8 +977,8 @@ Public Class BasicDemo
         Do
             checkPos = SerialPortCommunication.commandSend("ERD X", -1)
             ' The reply strings must match exactly, including the trailing carriage return
-            ' (Chr(13)).
-            If (checkPos = "ERD X0400" + Chr(13) Or checkPos = "ERD X6400" + Chr(13)) Then Exit Do
+            ' (vbCr).
+            If (checkPos = "ERD X0400" + vbCr Or checkPos = "ERD X6400" + vbCr) Then Exit Do
         Loop
 
 
@@ -989,14 +989,14 @@ Public Class BasicDemo
         Do
             ' Both speed fields must read zero, and the comparison depends on the exact space
             ' padding of the reply.
-            If SerialPortCommunication.commandSend("SPD", -1) = "SPD        0,       0" + Chr(13) Then
+            If SerialPortCommunication.commandSend("SPD", -1) = "SPD        0,       0" + vbCr Then
                 Exit Do
             End If
         Loop
 
         SerialPortCommunication.commandSend("HOM X", -1)
         Do
-            If SerialPortCommunication.commandSend("SPD", -1) = "SPD        0,       0" + Chr(13) Then
+            If SerialPortCommunication.commandSend("SPD", -1) = "SPD        0,       0" + vbCr Then
                 Exit Do
             End If
         Loop
@@ -1027,7 +1027,7 @@ Public Class BasicDemo
         Dim pData As IntPtr
         Dim stSaveParam As MyCamera.MV_SAVE_IMG_TO_FILE_PARAM = New MyCamera.MV_SAVE_IMG_TO_FILE_PARAM
 
-        m_ReadWriteLock.AcquireWriterLock(-1)
+        m_ReadWriteLock.AcquireWriterLock(Threading.Timeout.Infinite)
 
         If 0 = m_stFrameInfo.nFrameLen Then
             m_ReadWriteLock.ReleaseWriterLock()
@@ -1080,7 +1080,7 @@ Public Class BasicDemo
         Dim pData As IntPtr
         Dim stSaveParam As MyCamera.MV_SAVE_IMG_TO_FILE_PARAM = New MyCamera.MV_SAVE_IMG_TO_FILE_PARAM
 
-        m_ReadWriteLock.AcquireWriterLock(-1)
+        m_ReadWriteLock.AcquireWriterLock(Threading.Timeout.Infinite)
 
         If 0 = m_stFrameInfo.nFrameLen Then
             m_ReadWriteLock.ReleaseWriterLock()
