@@ -2,7 +2,7 @@ Imports System.Drawing.Imaging
 Imports System.IO
 Imports System.Threading
 
-''' <summary>Jobs 4 to 11: trigger, grabbing, saving, parameters, binning, ROI, save path, closing.</summary>
+''' <summary>Trigger, grabbing, saving, parameters, binning, ROI, save path and closing.</summary>
 Public Class CameraTests
 
     Private Shared Sub StartGrabbing(ByVal app As App)

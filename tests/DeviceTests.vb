@@ -1,8 +1,8 @@
-''' <summary>Jobs 1 to 3: start, device search, open and close.</summary>
+''' <summary>Start, device search, open and close.</summary>
 Public Class DeviceTests
 
     <Fact>
-    Public Sub StartOpensTheMainWindowAsThreadLoadSetsIt()
+    Public Sub StartOpensTheMainWindowAsItsLoadHandlerSetsIt()
         Using app As New App()
             Dim f = app.Form
             app.Run(Sub()

@@ -1,7 +1,8 @@
 Imports System.IO
 Imports System.Reflection
 
-''' <summary>Jobs 12 to 17 on the stage stand-in, which tests/run.sh starts (time scale 40).</summary>
+''' <summary>Port open and close, the assistant, jog, presets, the scan and one key start, on the stage stand-in,
+''' which tests/run.sh starts (time scale 40).</summary>
 Public Class StageTests
 
     ''' <summary>Sends a command to the stage through the program's own commandSend.</summary>
